@@ -129,7 +129,7 @@ Public Class AdvTreeSpecialColumnSorter
             Dim numValue As Double = Double.Parse(numStr, System.Globalization.CultureInfo.InvariantCulture)
 
             ' 提取单位并转换为字节
-            unit = match1.Groups(3).Value.ToUpper()
+            unit = match1.Groups(2).Value.ToUpper()
 
             Select Case unit
                 Case "BYTE", "BYTES"

@@ -9,7 +9,7 @@ Public Class frmPowerShellOut
     '多國語系化
     Private Sub MultiLanguage()
         ' English skips translation altogether.
-        If SOLVIREX.MultiLanguage.CurrentLanguage = SOLVIREX.MultiLanguage.LanguageType.English.ToString Then Exit Sub
+        If SOLVIREX.MultiLanguage.CurrentLanguage = SOLVIREX.MultiLanguage.LanguageType.en_US.ToString Then Exit Sub
 
         SOLVIREX.MultiLanguage.ComponentUpdateLangText(btnXClose, SOLVIREX.MultiLanguage.FormComponent.Button)
     End Sub

@@ -5,6 +5,20 @@ Module Module_HostEditorConfig
     ''' system folder instead of a fixed drive letter.
     ''' </summary>
     Public hostsFile As String = $"{SystemDirectory}\drivers\etc\hosts"
+    ''' <summary>
+    ''' The caption of a new row until its host is typed; it is no domain, so a row left as it is gets
+    ''' dropped.
+    ''' </summary>
+    Public strXXClickToAdd As String = "Click to add"
+    ''' <summary>
+    ''' The blocking address beside 0.0.0.0: a host pointed at it is not reached either.
+    ''' </summary>
+    Public strTestXXClick As String = "127.0.0.1"
+    ''' <summary>
+    ''' Adding a host adds its twin with or without this prefix, built with strCheckTrueWebsite.
+    ''' </summary>
+    Public strTestHttp As String = "www."
+    Public strCheckTrueWebsite As String = "www.{0}"
     Public Enum EnumHostStaus
         Blocked
         Accessible

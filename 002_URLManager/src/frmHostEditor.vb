@@ -64,7 +64,7 @@ Public Class frmHostEditor
     Private Sub MultiLanguage()
         ' For enUS the field defaults stay. Otherwise every caption and message is replaced from
         ' the language table.
-        If CurrentLanguage = LanguageType.enUS.ToString Then Exit Sub
+        If CurrentLanguage = LanguageType.en_US.ToString Then Exit Sub
         ComponentUpdateLangText(chHost, 2705)                                   '原始值= '稱號'
         ComponentUpdateLangText(chComments, 1435)                               '原始值= '註釋'
         ComponentUpdateLangText(chStatus, 413)                                  '原始值= '狀態'
