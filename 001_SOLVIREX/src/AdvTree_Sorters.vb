@@ -118,7 +118,7 @@ Public Class AdvTreeSpecialColumnSorter
     Private Function GetNumericValue(text As String) As Double
         Dim unit As String = ""
         ' 正则表达式匹配文件大小格式 (支持小数点)
-        Dim regex As New System.Text.RegularExpressions.Regex("^(\d+(?:,\d{3})*(?:\.\d+)?)\s*(bytes?|KB|MB|GB|TB)?.*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Dim regex As New System.Text.RegularExpressions.Regex("^(\d+(?:,\d{3})*(?:\.\d+)?)\s*(bytes?|KB|MB|GB|TB|PB)?(?:\s.*)?$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim match1 As System.Text.RegularExpressions.Match = regex.Match(text)
 
         If match1.Success Then

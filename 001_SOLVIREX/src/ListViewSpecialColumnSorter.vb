@@ -65,7 +65,7 @@ Public Class ListViewSpecialColumnSorter
 
     ' Fonction pour nettoyer une chaîne avant la comparaison
     Private Function CleanString(input As String) As String
-        Dim regex As New Regex("[^\d\.\s]")
+        Dim regex As New Regex("[^\w\.\s/:-]")
         ' Retire les caractères correspondant au motif
         Return regex.Replace(input, "").Trim()
     End Function
@@ -82,7 +82,7 @@ Public Class ListViewSpecialColumnSorter
         If match.Success Then
             ' Récupère la valeur numérique et l'unité si elles existent
             Dim value As Double = Double.Parse(match.Groups(1).Value.Replace(",", ""), System.Globalization.CultureInfo.InvariantCulture)
-            unit = match.Groups(3).Value.ToUpper()
+            unit = match.Groups(2).Value.ToUpper()
 
             ' Conversion des tailles selon l'unité spécifiée
             Select Case unit
