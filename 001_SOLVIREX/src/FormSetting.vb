@@ -122,14 +122,12 @@ Public Module FormSetting
     End Function
 
     ''' <summary>
-    ''' Shows the wait cursor over the form and keeps the control that started the work disabled until
-    ''' it is switched off again.
+    ''' Shows the wait cursor over the form, the control that started the work included. The
+    ''' control's Enabled state is left to the caller, which may change it while the work runs.
     ''' </summary>
     Public Sub WaitCursor(TurnOn As Boolean, FormName As Form, Sender As Object)
         FormName.UseWaitCursor = TurnOn
         FormName.Cursor = If(TurnOn, Cursors.WaitCursor, Cursors.Default)
-        Dim senderControl As Control = TryCast(Sender, Control)
-        If senderControl IsNot Nothing Then senderControl.Enabled = Not TurnOn
         Application.DoEvents()
     End Sub
 End Module
