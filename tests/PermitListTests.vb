@@ -6,8 +6,7 @@ Imports Microsoft.Win32
 Imports URLManager
 
 Public Class PermitListTests
-    Private Const NetworkFolderKey As String = "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}"
-    Private Const ShellFolderKey As String = NetworkFolderKey & "\ShellFolder"
+    Private Const ShellFolderKey As String = "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder"
 
     ''' <summary>
     ''' A hosts editor on a temp hosts file, with its own WMI stand-in folder and nothing saved yet.
@@ -111,6 +110,8 @@ Public Class PermitListTests
                                          Assert.Equal(Shows(permit, "strConnectionStatusLabel", "strNicConnected"), Text(permit, "lblConnectionStatus"))
                                          Assert.Equal("DNS: " & OwnDns(), Text(permit, "lblDNS"))
                                          Assert.Equal(Shows(permit, "strStatusLabel", "strNotAppliedStatus"), Text(permit, "lblStatus"))
+                                         Dim status = Member(Of Control)(permit, "lblStatus")
+                                         Assert.Same(status, permit.GetChildAtPoint(status.Location))
                                          Click(permit, "btnXApply")
                                          Assert.Equal({Member(Of String)(permit, "strNoAccessWarningMsg")}, messages)
                                          Assert.Equal("", OriginalNicNameDNS)
@@ -142,11 +143,11 @@ Public Class PermitListTests
 
     ''' <summary>
     ''' The box shows whether the Network Connections key is there; ticking it deletes the key,
-    ''' unticking it writes the key again.
+    ''' unticking it writes the key again. The key is left written, as Windows has it: Mono saves
+    ''' the new values a little later and fails when the key is gone by then.
     ''' </summary>
     <Fact>
     Public Sub DisableChangeIPBoxDeletesAndRecreatesTheKey()
-        Dim existed As Boolean = Registry.ClassesRoot.OpenSubKey(NetworkFolderKey) IsNot Nothing
         Registry.ClassesRoot.CreateSubKey(ShellFolderKey).Dispose()
         Dim editor = ShowEditor("127.0.0.1 localhost" & vbLf)
         Try
@@ -171,7 +172,6 @@ Public Class PermitListTests
                                      End Sub)
         Finally
             editor.Close()
-            If Not existed Then Registry.ClassesRoot.DeleteSubKeyTree(NetworkFolderKey, False)
         End Try
     End Sub
 

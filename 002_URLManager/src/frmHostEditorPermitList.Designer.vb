@@ -212,10 +212,10 @@ Partial Class frmHostEditorPermitList
         Me.BackColor = System.Drawing.SystemColors.Window
         Me.CancelButton = Me.btnXCancel
         Me.ClientSize = New System.Drawing.Size(624, 418)
+        Me.Controls.Add(Me.lblStatus)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Panel2)
         Me.Controls.Add(Me.PanelEx1)
-        Me.Controls.Add(Me.lblStatus)
         Me.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.ForeColor = System.Drawing.SystemColors.WindowText
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
