@@ -40,8 +40,7 @@ Public Class ShowHelpTip
             .AutoSize = True,
             .Padding = New Padding(16, 10, 16, 10),
             .BackColor = Color.FromArgb(64, 64, 64),
-            .ForeColor = Color.White,
-            .BorderStyle = BorderStyle.FixedSingle
+            .ForeColor = Color.White
         }
         FormName.Controls.Add(toast)
         Dim column As Integer = Position Mod 3, row As Integer = Position \ 3
