@@ -19,6 +19,9 @@ Public Class InternetConnectionCheck
             request.ReadWriteTimeout = TimeoutSeconds * 1000
             request.AllowAutoRedirect = True
             request.UserAgent = "Mozilla/5.0"
+            ' Mono keeps a timed-out request's connection counted against the server's limit of two, so
+            ' after two time-outs no other link of that server would be fetched; each check gets its own.
+            request.ConnectionGroupName = Guid.NewGuid().ToString()
             Using response As HttpWebResponse = DirectCast(request.GetResponse(), HttpWebResponse)
                 Dim status As Integer = CInt(response.StatusCode)
                 If status >= 200 AndAlso status < 300 Then Return "OK"
