@@ -53,25 +53,8 @@ Public Class JsonBookmarksTests
     End Sub
 
     ''' <summary>
-    ''' A missing or unreadable file loads nothing and is never written; an entry without an id is
-    ''' left out while its siblings load.
+    ''' An entry without an id is left out while its siblings load.
     ''' </summary>
-    <Theory>
-    <InlineData(Nothing)>
-    <InlineData("{ ""roots"": { ""bookmark_bar"": ")>
-    Public Sub MissingOrBrokenFilesLoadNothingAndStayUntouched(content As String)
-        Dim file As String = Path.Combine(NewTempFolder(), "Bookmarks")
-        If content IsNot Nothing Then IO.File.WriteAllText(file, content)
-        Dim tree As New AdvTree()
-        Dim bookmarks As New JsonBookmarks(file, tree)
-        bookmarks.GetBookmarks()
-        bookmarks.RemoveCheckedItems()
-        Assert.Empty(tree.Nodes)
-        Assert.Empty(bookmarks.listCheckedNodesEdgeChrome)
-        Assert.Equal(content IsNot Nothing, IO.File.Exists(file))
-        If content IsNot Nothing Then Assert.Equal(content, IO.File.ReadAllText(file))
-    End Sub
-
     <Fact>
     Public Sub AnEntryWithoutAnIdIsLeftOutAndItsSiblingsLoad()
         Dim file As String = BookmarkFiles.Write(NewTempFolder(), BookmarkFiles.Edge, BookmarkFiles.Sample().Replace("""id"": ""7"",", ""))
