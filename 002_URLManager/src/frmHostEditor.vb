@@ -483,6 +483,7 @@ Public Class frmHostEditor
         ' Re-read after the dialog so rows and line indexes match the file on disk.
         atHostEditor.Nodes.Clear()
         ReadHostsFile()
+        SetControlStatus()
     End Sub
 
     Private Sub BtnXPermit_Click(sender As Object, e As EventArgs) Handles btnXPermit.Click
@@ -514,6 +515,7 @@ Public Class frmHostEditor
                 If Not MyClsRegex.IsDomain(e.NewText.Trim.ToLower) Then
                     e.Cancel = True
                     selectedNode.Remove()
+                    adding = False
                     Exit Sub
                 Else
                     For Each node As DevComponents.AdvTree.Node In atHostEditor.Nodes
@@ -522,6 +524,7 @@ Public Class frmHostEditor
                                 ShowHelpTip.ShowToastNotification(Me, strSameHostExistsMsg, 4000, DevComponents.DotNetBar.eToastPosition.MiddleCenter, False, False)
                                 e.Cancel = True
                                 e.Cell.Parent.Remove()
+                                adding = False
                                 Exit Sub
                             End If
                         End If
