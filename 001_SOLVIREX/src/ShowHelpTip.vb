@@ -30,7 +30,8 @@ Public Class ShowHelpTip
     End Sub
 
     ''' <summary>
-    ''' Shows the message in a box over the form for Duration milliseconds.
+    ''' Shows the message in a box over the form for Duration milliseconds. The box draws its text with
+    ''' GDI+: with visual styles on, Mono draws no text in a bordered label sized to it.
     ''' </summary>
     Public Shared Sub ShowToastNotification(FormName As Form, Message As String, Duration As Integer, Position As eToastPosition,
                                             Optional ShowIcon As Boolean = False, Optional CloseOnClick As Boolean = False)
@@ -41,7 +42,8 @@ Public Class ShowHelpTip
             .Padding = New Padding(16, 10, 16, 10),
             .BackColor = Color.FromArgb(64, 64, 64),
             .ForeColor = Color.White,
-            .BorderStyle = BorderStyle.FixedSingle
+            .BorderStyle = BorderStyle.FixedSingle,
+            .UseCompatibleTextRendering = True
         }
         FormName.Controls.Add(toast)
         Dim column As Integer = Position Mod 3, row As Integer = Position \ 3
