@@ -74,7 +74,7 @@ Namespace DevComponents.DotNetBar.Controls
             buttonText.Text = ButtonCustom.Text
             buttonText.Visible = ButtonCustom.Visible AndAlso ButtonCustom.Text <> ""
             watermark.Text = _watermarkText
-            watermark.Bounds = New Rectangle(1, 1, Math.Max(ClientSize.Width - If(buttonText.Visible, buttonText.Width, 0) - 2, 1), Math.Max(ClientSize.Height - 2, 1))
+            watermark.Bounds = New Rectangle(1, 0, Math.Max(ClientSize.Width - If(buttonText.Visible, buttonText.Width, 0) - 2, 1), Math.Max(ClientSize.Height, 1))
             watermark.Visible = Text = "" AndAlso Not Focused AndAlso _watermarkText <> ""
         End Sub
 
