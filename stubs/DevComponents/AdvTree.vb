@@ -139,9 +139,6 @@ Namespace DevComponents.AdvTree
         Private _text As String = ""
         Friend ParentNode As Node
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(text As String)
             _text = If(text, "")
         End Sub
@@ -314,10 +311,6 @@ Namespace DevComponents.AdvTree
         Public Property CheckBoxVisible As Boolean
         Public Property MinHeight As Integer
 
-        Public Sub New()
-            Me.New("")
-        End Sub
-
         Public Sub New(text As String)
             Cells = New CellCollection(Me)
             Nodes = New NodeCollection(Me)
@@ -404,14 +397,6 @@ Namespace DevComponents.AdvTree
                 If TreeControl IsNot Nothing Then TreeControl.Invalidate()
             End Set
         End Property
-
-        Public Sub Expand()
-            Expanded = True
-        End Sub
-
-        Public Sub Collapse()
-            Expanded = False
-        End Sub
 
         Public Sub Remove()
             If ParentCollection IsNot Nothing Then ParentCollection.Remove(Me)
