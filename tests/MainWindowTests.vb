@@ -2,18 +2,20 @@ Imports DevComponents.DotNetBar
 Imports URLManager
 
 Public Class MainWindowTests
+    Public Sub New()
+        Dim data As String = NewTempFolder()
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", data)
+        BookmarkFiles.Write(data, BookmarkFiles.Edge)
+        Module_HostEditorConfig.hostsFile = Path.Combine(data, "hosts")
+        File.WriteAllText(Module_HostEditorConfig.hostsFile, "127.0.0.1 localhost" & vbLf)
+    End Sub
+
     ''' <summary>
     ''' The window as Main starts it, without the message loop: both screens are loaded inside it and
     ''' the status bar shows the total that the checker writes.
     ''' </summary>
     <Fact>
     Public Sub MainWindowHoldsBothScreensAndShowsTheCheckerTotal()
-        Dim data As String = NewTempFolder()
-        Environment.SetEnvironmentVariable("XDG_DATA_HOME", data)
-        BookmarkFiles.Write(data, BookmarkFiles.Edge)
-        Module_HostEditorConfig.hostsFile = Path.Combine(data, "hosts")
-        File.WriteAllText(Module_HostEditorConfig.hostsFile, "127.0.0.1 localhost" & vbLf)
-
         Using AnswerMessageBoxes("OK")
             Dim main As New frmMain()
             main.Show()
@@ -26,6 +28,35 @@ Public Class MainWindowTests
                 Assert.Equal(1, editor.atHostEditor.Nodes.Count)
                 Assert.False(Member(Of SuperTabItem)(checker, "stiChrome").Visible)
                 Assert.Equal(" Edge Chromium : Total : 4", main.liStatus.Text)
+            Finally
+                main.Close()
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Mono draws close, minimize and restore buttons for the screen on show; the screen stays open, and its
+    ''' toolstrip button shows it again filling the window.
+    ''' </summary>
+    <Fact>
+    Public Sub ScreensClosedOrRestoredFromMonosStripComeBackFillingTheWindow()
+        Using AnswerMessageBoxes("OK")
+            Dim main As New frmMain()
+            main.Show()
+            Try
+                Assert.True(WaitUntil(Function() main.MdiChildren.Length = 2))
+                Dim checker As frmFavChecker = main.MdiChildren.OfType(Of frmFavChecker).Single()
+                Dim editor As frmHostEditor = main.MdiChildren.OfType(Of frmHostEditor).Single()
+                checker.Close()
+                main.tsbHostEditor.PerformClick()
+                editor.WindowState = FormWindowState.Normal
+                main.tsbFavChecker.PerformClick()
+                Assert.False(checker.IsDisposed)
+                Assert.Same(checker, main.ActiveMdiChild)
+                Assert.Equal(FormWindowState.Maximized, checker.WindowState)
+                main.tsbHostEditor.PerformClick()
+                Assert.Same(editor, main.ActiveMdiChild)
+                Assert.Equal(FormWindowState.Maximized, editor.WindowState)
             Finally
                 main.Close()
             End Try

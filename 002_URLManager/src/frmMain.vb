@@ -5,6 +5,7 @@
 Public Class frmMain
     Private o_frmFavChecker As frmFavChecker
     Private o_frmHostEditor As frmHostEditor
+    Private closingMain As Boolean
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Text = appTitle
@@ -17,6 +18,8 @@ Public Class frmMain
         o_frmHostEditor.Show()
         o_frmFavChecker = New frmFavChecker With {.MdiParent = Me, .ControlBox = False, .WindowState = FormWindowState.Maximized}
         o_frmFavChecker.Show()
+        AddHandler o_frmHostEditor.FormClosing, AddressOf Screen_FormClosing
+        AddHandler o_frmFavChecker.FormClosing, AddressOf Screen_FormClosing
         tsbFavChecker.Checked = True
     End Sub
 
@@ -29,15 +32,24 @@ Public Class frmMain
     End Sub
 
     Private Sub ShowScreen(screen As Form, button As ToolStripButton)
+        screen.WindowState = FormWindowState.Maximized
         screen.Activate()
         tsbFavChecker.Checked = button Is tsbFavChecker
         tsbHostEditor.Checked = button Is tsbHostEditor
     End Sub
 
     ''' <summary>
+    ''' The screens live as long as the window: Mono draws a close button for them although ControlBox is False.
+    ''' </summary>
+    Private Sub Screen_FormClosing(sender As Object, e As FormClosingEventArgs)
+        e.Cancel = e.CloseReason = CloseReason.UserClosing AndAlso Not closingMain
+    End Sub
+
+    ''' <summary>
     ''' The screens are closed first, so that the column widths they save on FormClosed are kept.
     ''' </summary>
     Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        closingMain = True
         For Each screen As Form In MdiChildren
             screen.Close()
         Next
