@@ -295,13 +295,6 @@ Public Class FavCheckerTests
 
     ' ---- helpers ----
 
-    Private Shared Function OpenMain() As frmMain
-        Dim main As New frmMain()
-        main.Show()
-        Assert.True(WaitUntil(Function() main.MdiChildren.Length = 2))
-        Return main
-    End Function
-
     Private Shared Function CheckerOf(main As frmMain) As frmFavChecker
         Return main.MdiChildren.OfType(Of frmFavChecker).Single()
     End Function

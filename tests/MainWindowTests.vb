@@ -17,10 +17,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub MainWindowHoldsBothScreensAndShowsTheCheckerTotal()
         Using AnswerMessageBoxes("OK")
-            Dim main As New frmMain()
-            main.Show()
+            Dim main As frmMain = OpenMain()
             Try
-                Assert.True(WaitUntil(Function() main.MdiChildren.Length = 2))
                 Dim checker As frmFavChecker = main.MdiChildren.OfType(Of frmFavChecker).Single()
                 Dim editor As frmHostEditor = main.MdiChildren.OfType(Of frmHostEditor).Single()
                 Assert.True(checker.Visible AndAlso editor.Visible)
@@ -41,10 +39,8 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ScreensClosedOrRestoredFromMonosStripComeBackFillingTheWindow()
         Using AnswerMessageBoxes("OK")
-            Dim main As New frmMain()
-            main.Show()
+            Dim main As frmMain = OpenMain()
             Try
-                Assert.True(WaitUntil(Function() main.MdiChildren.Length = 2))
                 Dim checker As frmFavChecker = main.MdiChildren.OfType(Of frmFavChecker).Single()
                 Dim editor As frmHostEditor = main.MdiChildren.OfType(Of frmHostEditor).Single()
                 checker.Close()

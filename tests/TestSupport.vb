@@ -29,6 +29,16 @@ Friend Module TestSupport
     End Sub
 
     ''' <summary>
+    ''' The main window as Main starts it, without the message loop, once both screens are loaded in it.
+    ''' </summary>
+    Public Function OpenMain() As URLManager.frmMain
+        Dim main As New URLManager.frmMain()
+        main.Show()
+        Assert.True(WaitUntil(Function() main.MdiChildren.Length = 2))
+        Return main
+    End Function
+
+    ''' <summary>
     ''' While the returned object is alive, every modal dialog that opens is handed to the handler,
     ''' which answers it (returning True) or leaves it (False). The handler runs on this thread, from
     ''' inside the dialog's own message loop.
