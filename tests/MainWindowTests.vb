@@ -33,8 +33,8 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' Mono draws close, minimize and restore buttons for the screen on show; the screen stays open, and its
-    ''' toolstrip button shows it again filling the window.
+    ''' A screen shown from the toolstrip covers the whole MDI client. Mono draws close, minimize and restore
+    ''' buttons for the screen on show; the screen stays open, and its toolstrip button shows it again filling the window.
     ''' </summary>
     <Fact>
     Public Sub ScreensClosedOrRestoredFromMonosStripComeBackFillingTheWindow()
@@ -43,6 +43,10 @@ Public Class MainWindowTests
             Try
                 Dim checker As frmFavChecker = main.MdiChildren.OfType(Of frmFavChecker).Single()
                 Dim editor As frmHostEditor = main.MdiChildren.OfType(Of frmHostEditor).Single()
+                Dim client As MdiClient = main.Controls.OfType(Of MdiClient).Single()
+                main.tsbHostEditor.PerformClick()
+                main.tsbFavChecker.PerformClick()
+                Assert.True(checker.Bounds.Contains(client.ClientRectangle))
                 checker.Close()
                 main.tsbHostEditor.PerformClick()
                 editor.WindowState = FormWindowState.Normal

@@ -32,8 +32,8 @@ Public Class frmMain
     End Sub
 
     Private Sub ShowScreen(screen As Form, button As ToolStripButton)
-        screen.WindowState = FormWindowState.Maximized
         screen.Activate()
+        screen.WindowState = FormWindowState.Maximized
         tsbFavChecker.Checked = button Is tsbFavChecker
         tsbHostEditor.Checked = button Is tsbHostEditor
     End Sub
