@@ -37,6 +37,19 @@ Public Class SolvirexTests
     End Sub
 
     <Fact>
+    Public Sub FormatUnitReadsBackASizeItWroteWithADecimalComma()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim text As String = FormatUnit.ConvertBytesToNumberAndUnitSize(1610612736)
+            Assert.Equal("1,5 GB", text)
+            Assert.Equal(1610612736L, FormatUnit.ConvertDifferentUnitToBytes(text))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FormatUnitThrowsOnASizeBeyondLong()
         Assert.Throws(Of OverflowException)(Function() FormatUnit.ConvertDifferentUnitToBytes("9000 PB"))
     End Sub
@@ -219,9 +232,13 @@ Public Class SolvirexTests
     <Fact>
     Public Sub SearchItemsShowsTheMatchingRowsOfTheBackup()
         Dim list As ListView = NewListView("apple|red", "banana|yellow", "cherry|Red")
+        Dim fruit As New ListViewGroup("Fruit")
+        list.Groups.Add(fruit)
+        list.Items(2).Group = fruit
         SetListView.BackupSearch(list)
         Assert.Equal(2, SetListView.SearchItems(list, "RED", {1}))
         Assert.Equal("apple|cherry", Texts(list, 0))
+        Assert.Same(fruit, list.Items(1).Group)
         Assert.Equal(0, SetListView.SearchItems(list, "red", {0}))
         Assert.Equal(0, list.Items.Count)
 
@@ -233,6 +250,7 @@ Public Class SolvirexTests
 
         Assert.Equal(0, SetListView.SearchItems(list, "", {0}))
         Assert.Equal("banana|cherry|date", Texts(list, 0))
+        Assert.Same(fruit, list.Items(1).Group)
     End Sub
 
     ' ---- MyClsAccessXML ----
@@ -279,9 +297,17 @@ Public Class SolvirexTests
         MyClsAccessXML.XMLWriteNode(file, "version", "v", "2")
 
         Assert.Equal("a.example;b.example", Rows(MyClsAccessXML.XMLRead1(file, "Hosts")))
+        Assert.Equal("a.example,1.2.3.4,first;b.example,5.6.7.8,", Rows(MyClsAccessXML.XMLRead3(file, "Hosts")))
         Assert.Equal("v,2", Rows(MyClsAccessXML.XMLRead2(file, "Version")))
         Dim first As XElement = XDocument.Load(file).Root.Element("Hosts").Element("item")
-        Assert.Equal({"key=a.example", "value1=1.2.3.4", "value2=first"}, first.Attributes().Select(Function(a) $"{a.Name}={a.Value}"))
+        Assert.Equal({"key=a.example", "value=1.2.3.4", "three=first"}, first.Attributes().Select(Function(a) $"{a.Name}={a.Value}"))
+
+        Dim pairs As New DataTable()
+        pairs.Columns.Add("name")
+        pairs.Columns.Add("text")
+        pairs.Rows.Add("1", "one")
+        MyClsAccessXML.XMLWriteDataTable(file, "Texts", pairs)
+        Assert.Equal("1,one", Rows(MyClsAccessXML.XMLRead2(file, "Texts")))
     End Sub
 
     <Fact>
@@ -315,10 +341,15 @@ Public Class SolvirexTests
         Assert.False(ok)
 
         Dim marker As String = Path.Combine(NewTempFolder(), "done")
-        Assert.Equal("", SystemCommandRunner.RunCmd($"sleep 1; echo done > {marker}", ok, waitForExit:=False, captureOutput:=False))
+        Assert.Equal("", SystemCommandRunner.RunCmd($"sleep 1; echo done > {marker}", ok, waitForExit:=False))
         Assert.True(ok)
         Assert.False(File.Exists(marker))
         Assert.True(WaitUntil(Function() File.Exists(marker)))
+
+        ' Much error text while the output is still open does not stall the command.
+        Dim noisy = Task.Run(Function() SystemCommandRunner.RunCmd("head -c 100000 /dev/zero | tr '\0' e >&2; echo out", Nothing))
+        Assert.True(noisy.Wait(20000))
+        Assert.Equal("out" & vbLf, noisy.Result)
     End Sub
 
     <Fact>
@@ -349,12 +380,21 @@ Public Class SolvirexTests
         Dim script As String = Path.Combine(NewTempFolder(), "test.ps1")
         IO.File.WriteAllText(script, "Write-Output ""script $((Get-Culture).Name)""")
         Assert.Equal("script en-US", SystemCommandRunner.RunPowerShell(script, forceEnglishOutput:=True).Trim())
+
+        ' Much error text while the output is still open does not stall the command.
+        Dim noisy = Task.Run(Function() SystemCommandRunner.RunPowerShell("Write-Output done; [Console]::Error.Write('e' * 100000)"))
+        Assert.True(noisy.Wait(30000))
+        Assert.Equal("done", noisy.Result.Trim())
     End Sub
 
     <Fact>
     Public Sub RunPowerShellReportsFailures()
         Dim ok As Boolean = True
         Assert.Contains("boom", SystemCommandRunner.RunPowerShell("Write-Error boom; exit 3", runOk:=ok))
+        Assert.False(ok)
+        ' A failure without error text gives no text, in English too.
+        Assert.Equal("", SystemCommandRunner.RunPowerShell("Write-Output hi; exit 5", runOk:=ok))
+        Assert.Equal("", SystemCommandRunner.RunPowerShell("Write-Output hi; exit 5", runOk:=ok, forceEnglishOutput:=True))
         Assert.False(ok)
         ok = True
         Assert.Equal("", SystemCommandRunner.RunPowerShell(New String() {}, runOk:=ok))
@@ -364,6 +404,9 @@ Public Class SolvirexTests
         Assert.False(ok)
         ok = True
         Assert.Equal("", SystemCommandRunner.RunPowerShell("Start-Sleep 3", runOk:=ok, captureOutput:=False, timeoutMs:=300))
+        Assert.False(ok)
+        ok = True
+        Assert.Equal("", SystemCommandRunner.RunPowerShell("Start-Sleep 3", runOk:=ok, timeoutMs:=300))
         Assert.False(ok)
     End Sub
 
@@ -379,7 +422,7 @@ Public Class SolvirexTests
             Assert.NotEqual("", SystemCommandRunner.RunDism("/Online", runOk:=ok))
             Assert.False(ok)
             ok = True
-            Assert.Equal("", SystemCommandRunner.RunPowerShell("Write-Output hi", runOk:=ok))
+            Assert.NotEqual("", SystemCommandRunner.RunPowerShell("Write-Output hi", runOk:=ok))
             Assert.False(ok)
         Finally
             Environment.SetEnvironmentVariable("PATH", path)

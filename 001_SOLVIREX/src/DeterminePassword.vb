@@ -6,7 +6,7 @@ Namespace SOLVIREX
                 If Not MainProgramPasswordPass Then
                     Dim fp As New frmLoginPassword
                     fp.ShowDialog()
-                    fp.Close()
+                    fp.Dispose()
                     Return pwdPass
                 End If
             End If

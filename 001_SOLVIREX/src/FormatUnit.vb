@@ -74,7 +74,8 @@ Public Class FormatUnit
 
         If match.Success Then
             ' Parse the numeric value
-            Dim numericValue As Double = Double.Parse(match.Groups(1).Value.Replace(",", ""), CultureInfo.InvariantCulture)
+            ' Read in the current culture, whose separators ConvertBytesToNumberAndUnitSize writes.
+            Dim numericValue As Double = Double.Parse(match.Groups(1).Value, NumberStyles.Number, CultureInfo.CurrentCulture)
             Dim unit As String = If(match.Groups(3).Success, match.Groups(3).Value.ToUpper(), "B")
             ' Convert to bytes
             Return ConvertToBytes(numericValue, unit)

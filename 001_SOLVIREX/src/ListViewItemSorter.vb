@@ -11,7 +11,7 @@ Public Class ListViewItemSorter
     End Sub
 
     Private m_ColumnNumber As Integer
-    Private Shared m_SortOrder As SortOrder
+    Private m_SortOrder As SortOrder
     Private m_IsDateColumn As Boolean
 
     ''' <summary>
@@ -47,10 +47,10 @@ Public Class ListViewItemSorter
         End If
 
         ' Remove Disk (sfx)
-        If IsNumeric(string_x) Then
+        If IsNumeric(string_x.Replace("(sfx)", "")) Then
             string_x = string_x.Replace("(sfx)", "")
         End If
-        If IsNumeric(string_y) Then
+        If IsNumeric(string_y.Replace("(sfx)", "")) Then
             string_y = string_y.Replace("(sfx)", "")
         End If
         Dim result As Integer

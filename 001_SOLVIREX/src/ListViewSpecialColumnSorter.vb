@@ -4,10 +4,7 @@ Namespace SOLVIREX
 Public Class ListViewSpecialColumnSorter
     Implements IComparer
     Private m_ColumnNumber As Integer
-    ''' <summary>
-    ''' This field is Shared, so the order set by the latest constructor applies to every instance.
-    ''' </summary>
-    Private Shared m_SortOrder As SortOrder
+    Private m_SortOrder As SortOrder
 
     ' Constructeur avec la colonne et l'ordre de tri
     Private Sub New(column_number As Integer, sort_order As SortOrder)

@@ -176,9 +176,10 @@ Public Class MyClsAccessXML
     ''' <param name="XMLPath">XML文件的完整路径</param>
     ''' <param name="XMLNodeName">XML根下面你打算写入的子节点名称</param>
     ''' <param name="DataTableName">要写入的DataTable</param>
+    ''' <returns>False when the file could not be loaded or saved</returns>
     ''' <remarks></remarks>
-    Public Overloads Shared Sub XMLWriteDataTable(ByVal XMLPath As String, ByVal XMLNodeName As String,
-                                                  ByVal DataTableName As DataTable)
+    Public Overloads Shared Function XMLWriteDataTable(ByVal XMLPath As String, ByVal XMLNodeName As String,
+                                                  ByVal DataTableName As DataTable) As Boolean
         Try
             Dim fieldCount As Integer = DataTableName.Columns.Count
             Dim xmlDoc As New Xml.XmlDocument
@@ -193,7 +194,7 @@ Public Class MyClsAccessXML
             '把要修改的节点前的节点赋于节点列表
             nodelists = node.ChildNodes
             '删除节点
-            For Each NOD As Xml.XmlNode In nodelists
+            For Each NOD As Xml.XmlNode In nodelists.Cast(Of Xml.XmlNode).ToList()
                 ' Old sections match ignoring case, but the new section is created with
                 ' XMLNodeName exactly as passed.
                 If NOD.Name.ToLower = XMLNodeName.ToLower Then
@@ -216,9 +217,10 @@ Public Class MyClsAccessXML
 
                 '循环添加其余的属性集合
                 For i As Integer = 1 To fieldCount - 1
-                    ' Columns after the first become value1, value2 and so on, so a two-column
-                    ' table writes key and value1, not the value attribute that XMLRead2 reads.
-                    xmlNodeE.SetAttribute("value" & i, row(i).ToString)
+                    ' The second and third columns become the value and three attributes that
+                    ' XMLRead2 and XMLRead3 read back; any further column becomes value3, value4 and
+                    ' so on.
+                    xmlNodeE.SetAttribute(If(i = 1, "value", If(i = 2, "three", "value" & i)), row(i).ToString)
                 Next
 
                 Dim appendedNode = newNode.AppendChild(xmlNodeE)
@@ -230,10 +232,12 @@ Public Class MyClsAccessXML
             ' The caller's table is disposed only after a successful save; if anything throws
             ' first it is left undisposed.
             DataTableName.Dispose()
+            Return True
         Catch ex As Exception
 
         End Try
-    End Sub
+        Return False
+    End Function
     ''' <summary>
     ''' 向XML文件写入一个key和value
     ''' </summary>
@@ -241,9 +245,10 @@ Public Class MyClsAccessXML
     ''' <param name="XMLNodeName">根节点下面要新增的节点名称</param>
     ''' <param name="Key">节点Key</param>
     ''' <param name="Value">节点Value</param>
+    ''' <returns>False when the file could not be loaded or saved</returns>
     ''' <remarks></remarks>
-    Public Overloads Shared Sub XMLWriteNode(ByVal XMLPath As String, ByVal XMLNodeName As String,
-                                          ByVal Key As String, ByVal Value As String)
+    Public Overloads Shared Function XMLWriteNode(ByVal XMLPath As String, ByVal XMLNodeName As String,
+                                          ByVal Key As String, ByVal Value As String) As Boolean
         Try
             Dim xmlDoc As New Xml.XmlDocument
             xmlDoc.Load(XMLPath)
@@ -257,7 +262,7 @@ Public Class MyClsAccessXML
             '把要修改的节点前的节点赋于节点列表
             nodelists = node.ChildNodes
             '删除节点
-            For Each NOD As Xml.XmlNode In nodelists
+            For Each NOD As Xml.XmlNode In nodelists.Cast(Of Xml.XmlNode).ToList()
                 If NOD.Name.ToLower = XMLNodeName.ToLower Then
                     node.RemoveChild(NOD)
                 End If
@@ -280,11 +285,12 @@ Public Class MyClsAccessXML
             newNode.AppendChild(xmlNodeE)
             '更新XML文件
             xmlDoc.Save(XMLPath)
-
+            Return True
         Catch ex As Exception
 
         End Try
-    End Sub
+        Return False
+    End Function
     ''' <summary>
     ''' 把一个ListView转换为DataTable
     ''' </summary>

@@ -85,10 +85,10 @@ Public Class SetListView
 		Try
 			ListViewName.Items.Clear()
 
-			' An empty search restores every row but returns 0.
+			' An empty search restores every row, each in its group, but returns 0.
 			If String.IsNullOrEmpty(ComparedString) Then
 				For Each item As ListViewItem In allItems
-					ListViewName.Items.Add(CType(item.Clone(), ListViewItem))
+					ListViewName.Items.Add(CType(item.Clone(), ListViewItem)).Group = item.Group
 				Next
 				Exit Try
 			End If
@@ -100,6 +100,7 @@ Public Class SetListView
 				For Each colIndex As Byte In ColumnIndexes
 					If colIndex >= 0 AndAlso colIndex < item.SubItems.Count AndAlso item.SubItems(colIndex).Text.ToLower().Contains(comparedStringLower) Then
 						Dim newItem As ListViewItem = CType(item.Clone(), ListViewItem)
+						newItem.Group = item.Group
 						ListViewName.Items.Add(newItem)
 						matchedItemCount += 1
 						Exit For

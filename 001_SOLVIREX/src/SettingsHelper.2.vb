@@ -123,9 +123,8 @@ Public Class SettingsHelper
             Dim settingsUris As New List(Of String)
             Dim settingsDisplayNames As New Dictionary(Of String, SettingsPageInfo)(StringComparer.OrdinalIgnoreCase)
 
-            ' A file with no U| lines still yields an empty list rather than Nothing, so
-            ' listAllSettingsURIs treats the URIs as loaded and does not rescan until the DLL
-            ' write time or the Windows version changes.
+            ' A file with no U| lines, as saved by a name lookup before any listing, leaves the
+            ' list Nothing, so listAllSettingsURIs scans the DLL.
             For i = 3 To lines.Length - 1
                 Dim line = lines(i)
 
@@ -146,7 +145,7 @@ Public Class SettingsHelper
                 End If
             Next
 
-            cachedSettingsUris = settingsUris
+            If settingsUris.Count > 0 Then cachedSettingsUris = settingsUris
             cachedSettingsDisplayNames = settingsDisplayNames
         Catch
             ' 缓存损坏时忽略，后续直接重新分析 DLL。
@@ -201,10 +200,10 @@ Public Class SettingsHelper
             Dim dllText = Encoding.Unicode.GetString(buffer)
 
             Dim uris As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-            ' Matches run from the prefix up to the next whitespace. Results are lowercased and
-            ' put in a case-insensitive set, so "MS-Settings:Fonts" and "ms-settings:fonts" become
-            ' one entry.
-            For Each settingMatch As Match In Regex.Matches(dllText, "(?:ms-settings|windowsdefender)[^\s]+", RegexOptions.IgnoreCase)
+            ' Matches run from the prefix up to the next whitespace or the string's terminating
+            ' NUL. Results are lowercased and put in a case-insensitive set, so "MS-Settings:Fonts"
+            ' and "ms-settings:fonts" become one entry.
+            For Each settingMatch As Match In Regex.Matches(dllText, "(?:ms-settings|windowsdefender)[^\s\0]+", RegexOptions.IgnoreCase)
                 uris.Add(settingMatch.Value.ToLowerInvariant())
             Next
 
@@ -223,7 +222,7 @@ Public Class SettingsHelper
     ''' <summary>
     ''' Checks the Windows version again rather than using cachedIsWindows11. The lookup returns
     ''' "Group$Suffix". For example, "Touchpad$SystemSettingsAdminFlows" gives the group "Touchpad",
-    ''' and "SystemSettingsAdminFlows" is passed to GetDisplayName.
+    ''' and "SystemSettingsAdminFlows" is passed to GetDisplayName with "Touchpad" as the page key.
     ''' </summary>
     Private Shared Function BuildSettingsPageInfo(uri As String) As SettingsPageInfo
         Dim temp As String
@@ -237,7 +236,7 @@ Public Class SettingsHelper
         If temp <> "" Then
             Dim parts = temp.Split("$"c)
             If parts.Length >= 2 Then
-                Return New SettingsPageInfo(uri, parts(0), GetDisplayName(parts(1)))
+                Return New SettingsPageInfo(uri, parts(0), GetDisplayName(parts(1), parts(0)))
             End If
         End If
 
@@ -320,8 +319,8 @@ Public Class SettingsHelper
     End Function
 
     '获取控制面板项名称
-    Private Shared Function GetDisplayName(ByVal MapSubtreeName As String) As String
-        Dim initCommand = "@{Microsoft." & MapSubtreeName & ".pri?ms-resource://Microsoft./Resources/"
+    Private Shared Function GetDisplayName(ByVal MapSubtreeName As String, ByVal PageKey As String) As String
+        Dim initCommand = "@{Microsoft." & MapSubtreeName & ".pri?ms-resource://Microsoft./Resources/" & PageKey & "}"
         Dim IsSystemResourced = GetResourceStringFromFile.GetResourceFromIndirectString(initCommand)
 
         ' A Nothing result from the resource lookup becomes "".

@@ -147,20 +147,22 @@ Public Class SettingsHelper
                 If line.StartsWith("U=") Then
                     uris.Add(DecodeCacheValue(line.Substring(2)))
                 ElseIf line.StartsWith("I=") Then
-                    Dim parts As String() = line.Split("|"c)
-                    If parts.Length = 4 Then
-                        Dim decodedUri As String = DecodeCacheValue(parts(1))
+                    ' SavePersistentCache_NoLock writes "I=" & uri & "|" & group & "|" & name.
+                    Dim parts As String() = line.Substring(2).Split("|"c)
+                    If parts.Length = 3 Then
+                        Dim decodedUri As String = DecodeCacheValue(parts(0))
                         displayNames(decodedUri) = New SettingsPageInfo(
                             decodedUri,
-                            DecodeCacheValue(parts(2)),
-                            DecodeCacheValue(parts(3)))
+                            DecodeCacheValue(parts(1)),
+                            DecodeCacheValue(parts(2)))
                     End If
                 End If
             Next
 
             ' Assigned only after the whole file parsed. An exception part way through leaves the
-            ' empty caches in place rather than half-filled ones.
-            cachedSettingsUris = uris
+            ' empty caches in place rather than half-filled ones. A file without URI lines, as a
+            ' name lookup saves it before any listing, leaves the list Nothing so it is scanned.
+            If uris.Count > 0 Then cachedSettingsUris = uris
             cachedSettingsDisplayNames = displayNames
         Catch
         End Try

@@ -45,8 +45,10 @@ Public Class SystemCommandRunner
                     runOk = True
                     Return "" ' 这种情况下输出不捕获
                 Else
+                    ' stderr is read alongside stdout, so a full error pipe cannot stall DISM.
+                    Dim errTask = proc.StandardError.ReadToEndAsync()
                     Dim output = proc.StandardOutput.ReadToEnd()
-                    Dim err = proc.StandardError.ReadToEnd()
+                    Dim err = errTask.Result
                     proc.WaitForExit() ' 等待完成再检查退出码
                     runOk = (proc.ExitCode = 0) ' 退出码为0表示成功
                     If runOk Then
@@ -103,8 +105,8 @@ Public Class SystemCommandRunner
                 psi.UseShellExecute = False
                 psi.CreateNoWindow = True
 
-                ' 是否捕获输出
-                If captureOutput Then
+                ' 是否捕获输出: only a call that waits for the exit can take the output.
+                If captureOutput AndAlso waitForExit Then
                     psi.RedirectStandardOutput = True
                     psi.RedirectStandardError = True
                     ' When no encoding is given, Process uses its default encoding for the
@@ -129,9 +131,12 @@ Public Class SystemCommandRunner
                     Dim stdout As String = ""
                     Dim stderr As String = ""
 
-                    If captureOutput Then
+                    If captureOutput AndAlso waitForExit Then
+                        ' stderr is read alongside stdout, so a full error pipe cannot stall the
+                        ' command.
+                        Dim stderrTask = proc.StandardError.ReadToEndAsync()
                         stdout = proc.StandardOutput.ReadToEnd()
-                        stderr = proc.StandardError.ReadToEnd()
+                        stderr = stderrTask.Result
                     End If
 
                     If waitForExit Then
@@ -145,8 +150,8 @@ Public Class SystemCommandRunner
                     Else
                         ' 不等待退出
                         runOk = True
-                        ' Output read above is not returned in this branch. runOk only reports
-                        ' that the process started.
+                        ' No output is read in this branch. runOk only reports that the process
+                        ' started.
                         Return "" ' 无法获取退出码和输出
                     End If
                 End If
@@ -240,7 +245,7 @@ Public Class SystemCommandRunner
                     runArg = $"-Command ""{encoding}$OutputEncoding=[System.Text.Encoding]::UTF8;[System.Globalization.CultureInfo]::CurrentCulture=0x0409;[System.Threading.Thread]::CurrentThread.CurrentUICulture=0x0409;& '{filePath}'"""
                     isFileExecution = False
                 Else
-                    runArg = $"-Command ""& {encoding}$OutputEncoding=[System.Text.Encoding]::UTF8;[System.Globalization.CultureInfo]::CurrentCulture=0x0409;[System.Threading.Thread]::CurrentThread.CurrentUICulture=0x0409;{runArg}"""
+                    runArg = $"-Command ""{encoding}$OutputEncoding=[System.Text.Encoding]::UTF8;[System.Globalization.CultureInfo]::CurrentCulture=0x0409;[System.Threading.Thread]::CurrentThread.CurrentUICulture=0x0409;{runArg}"""
                 End If
             Else
                 ' A script runs with -File only when no encoding prefix is needed, meaning the
@@ -254,13 +259,16 @@ Public Class SystemCommandRunner
                         isFileExecution = False
                     End If
                 Else
-                    runArg = $"-Command ""& {encoding}{runArg}"""
+                    ' The call operator goes before the command alone, never before the encoding
+                    ' assignment; after that prefix the command runs as its own statement.
+                    runArg = $"-Command ""{If(encoding = "", "& ", encoding)}{runArg}"""
                 End If
             End If
 
             If showWindow Then
                 psi.FileName = psexe
-                psi.Arguments = runArg
+                ' -NoExit keeps the window open after the command when it is not to close by itself.
+                psi.Arguments = If(autoCloseWindow, runArg, "-NoExit " & runArg)
                 psi.UseShellExecute = True
                 psi.CreateNoWindow = False
             Else
@@ -303,10 +311,10 @@ Public Class SystemCommandRunner
                     Dim stdout As String = ""
                     Dim stderr As String = ""
                     If captureOutput Then
-                        ' ReadToEnd returns only once the process closes its output streams, so
-                        ' the timeout below starts counting from that point.
-                        stdout = proc.StandardOutput.ReadToEnd()
-                        stderr = proc.StandardError.ReadToEnd()
+                        ' Both streams are read at the same time, so neither pipe can fill and stall
+                        ' the command, and the timeout below counts from the start.
+                        Dim stdoutTask = proc.StandardOutput.ReadToEndAsync()
+                        Dim stderrTask = proc.StandardError.ReadToEndAsync()
 
                         If waitForExit Then
                             If timeoutMs > 0 Then
@@ -318,6 +326,8 @@ Public Class SystemCommandRunner
                                 proc.WaitForExit()
                             End If
 
+                            stdout = stdoutTask.Result
+                            stderr = stderrTask.Result
                             runOk = proc.ExitCode = 0
                             If runOk Then
                                 Return stdout
@@ -333,7 +343,7 @@ Public Class SystemCommandRunner
                         Else
                             ' 不等待进程退出
                             runOk = True
-                            Return stdout
+                            Return stdoutTask.Result
                         End If
 
                     Else
@@ -371,11 +381,10 @@ Public Class SystemCommandRunner
                     End If
                 End If
             End Using
-        Catch
-            ' Every exception is swallowed and an empty string is returned. RunDism and RunCmd
-            ' return the exception message instead.
+        Catch ex As Exception
+            ' As in RunDism and RunCmd, the exception message comes back in place of output.
             runOk = False
-            Return ""
+            Return ex.Message
         End Try
     End Function
 
