@@ -127,6 +127,9 @@ Public Class FavCheckerTests
                 Assert.Equal("Stop", checker.btnxStartCheck.Text)
                 Assert.True(main.liPB.Visible)
                 Assert.Equal(4, main.liPB.Maximum)
+                ' Coming back to the screen while the check runs leaves it running.
+                CallMember(checker, "OnActivated", EventArgs.Empty)
+                Assert.True(checker.btnxStartCheck.Text = "Stop" AndAlso main.liPB.Visible)
                 Assert.True(WaitUntil(Function() main.liStatus.Text = "3 / 4"))
                 Assert.Equal(3, main.liPB.Value)
                 Assert.True(WaitUntil(Function() main.liStatus.Text.Contains("Check completed")))

@@ -369,6 +369,26 @@ Public Class HostEditorTests
     End Sub
 
     <Fact>
+    Public Sub AHostsFileThatCouldNotBeReadIsNotSavedOver()
+        Dim editor As frmHostEditor = OpenEditor()
+        Dim messages As New List(Of String)
+        Try
+            Using AnswerMessageBoxes("OK", messages)
+                Using New FileStream(hostsFile, FileMode.Open, FileAccess.Read, FileShare.None)
+                    CallMember(editor, "LoadHosts")
+                End Using
+                Assert.Single(messages)
+                Assert.StartsWith(Text(editor, "strOperationFailedMsg"), messages(0))
+                editor.biSave.RaiseClick()
+            End Using
+            Assert.Equal(2, messages.Count)
+            Assert.Equal(SampleLines, File.ReadAllLines(hostsFile))
+        Finally
+            editor.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BackupWritesDatedCopiesAndRestoreReloadsOne()
         Dim editor As frmHostEditor = OpenEditor()
         Dim target As String = Path.Combine(folder, "sub"), restoreFrom As String = Nothing

@@ -167,7 +167,9 @@ Public Class PermitListTests
                                          Using key = Registry.ClassesRoot.OpenSubKey(ShellFolderKey)
                                              Assert.Equal("Network Connections", key.GetValue(""))
                                              Assert.Equal("::{7007acc7-3202-11d1-aad2-00805fc1270e}", key.GetValue("ParsingName"))
-                                             Assert.Equal(New Byte() {0, 0, 0, &H20}, key.OpenSubKey(".\Background\shell\AdvancedSettings\command").GetValue(""))
+                                             Dim command = key.OpenSubKey(".\Background\shell\AdvancedSettings\command")
+                                             Assert.Equal(RegistryValueKind.ExpandString, command.GetValueKind(""))
+                                             Assert.Equal(System.Text.Encoding.Unicode.GetString({0, 0, 0, &H20}), command.GetValue("", Nothing, RegistryValueOptions.DoNotExpandEnvironmentNames))
                                          End Using
                                      End Sub)
         Finally

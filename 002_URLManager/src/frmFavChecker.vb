@@ -196,10 +196,13 @@ Public Class frmFavChecker
         ' Called with Nothing arguments; the handler reads only SuperTabControl1.SelectedTab.
         SuperTabControl1_SelectedTabChanged(Nothing, Nothing)
 
-        StopCheck()
+        ' A running check keeps its controls; CheckStopped resets them when it ends.
+        If Not checkRunning Then StopCheck()
     End Sub
 
     Private Sub frmFavChecker_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        ' A check still running stops starting new links.
+        If cancellationTokenSource IsNot Nothing Then cancellationTokenSource.Cancel()
         ' These saved widths are read back in SetControlProperty the next time the form opens.
         FormSetting.WriteAdvTreeColumnWidths(atEdgeBookmarks, configKeyName)
         FormSetting.WriteAdvTreeColumnWidths(atChromeBookmarks, configKeyName)

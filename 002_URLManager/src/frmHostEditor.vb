@@ -37,6 +37,8 @@ Public Class frmHostEditor
     Private strOperationFailedMsg As String = "操作失敗"
     Private hostsFileLines As New List(Of String)()
     Private hostsEntryLineIndexes As New HashSet(Of Integer)()
+    ' Set while the last read of the hosts file failed, so that no save writes the part read over it.
+    Private hostsFileReadFailed As Boolean
 
     Private Sub frmHostEditor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         MultiLanguage()
@@ -149,6 +151,7 @@ Public Class frmHostEditor
     Sub ReadHostsFile()
         hostsFileLines.Clear()
         hostsEntryLineIndexes.Clear()
+        hostsFileReadFailed = False
 
         Try
             ' Encoding.Default is the system ANSI code page; WriteHostFile writes with the same
@@ -207,11 +210,13 @@ Public Class frmHostEditor
                 End While
             End Using
         Catch ex As Exception
-
+            hostsFileReadFailed = True
+            MessageBox.Show(String.Format("{0}{1}{2}", strOperationFailedMsg, vbCrLf, ex.Message), appTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Function WriteHostFile() As Boolean
+        If hostsFileReadFailed Then Return False
         ' If the file cannot be deleted, its permissions are changed first. When that fails the
         ' method returns False before any line is written.
         If Not FilePermission.CanDeleteFileFolder(hostsFile) Then

@@ -335,7 +335,7 @@ Public Class frmHostEditorPermitList
                         Dim regNicConfig As String = $"SYSTEM\CurrentControlSet\Services\Tcpip\Parameters\Interfaces\{Convert.ToString(mo("SettingID"))}"
                         ' A missing DhcpIPAddress value comes back as String.Empty and is treated
                         ' the same as a blank one.
-                        Return String.IsNullOrWhiteSpace(OperateRegistry.REG_SZ_GetValue(Registry.LocalMachine, regNicConfig, "DhcpIPAddress", String.Empty)) ' Is ipaddress empty?
+                        Return Not String.IsNullOrWhiteSpace(OperateRegistry.REG_SZ_GetValue(Registry.LocalMachine, regNicConfig, "DhcpIPAddress", String.Empty)) ' Is there a leased ipaddress?
                     End If
                 End If
             Next
@@ -405,9 +405,11 @@ Public Class frmHostEditorPermitList
         Get
             Try
                 ' A missing ShellFolder key means hidden, so True. A read error gives False.
-                If Registry.ClassesRoot.OpenSubKey(String.Format("{0}", "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder")) Is Nothing Then
+                Dim shellFolderKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(String.Format("{0}", "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder"))
+                If shellFolderKey Is Nothing Then
                     Return True
                 Else
+                    shellFolderKey.Close()
                     Return False
                 End If
             Catch ex As Exception
@@ -439,17 +441,19 @@ Public Class frmHostEditorPermitList
                     regKey.SetValue("ParsingName", "::{7007acc7-3202-11d1-aad2-00805fc1270e}", RegistryValueKind.ExpandString)
 
                     ' [HKEY_CLASSES_ROOT\CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\shellfolder\Background]
-                    regKey.CreateSubKey(".\Background").SetValue("", "Advanced Advanced &Settings...", RegistryValueKind.ExpandString)
+                    With regKey.CreateSubKey(".\Background") : .SetValue("", "Advanced Advanced &Settings...", RegistryValueKind.ExpandString) : .Close() : End With
 
                     ' [HKEY_CLASSES_ROOT\CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\shellfolder\Background\shell\AdvancedSettings]@="Advanced Advanced &Settings..."
-                    regKey.CreateSubKey(".\Background\shell\AdvancedSettings").SetValue("", "Advanced Advanced &Settings...", RegistryValueKind.ExpandString)
-                    regKey.CreateSubKey(".\Background\shell\AdvancedSettings").SetValue("LegacySettingsVerb", "rundll32.exe netshell.dll,Control_RunDLL ncpa.cpl,,5")
+                    With regKey.CreateSubKey(".\Background\shell\AdvancedSettings") : .SetValue("", "Advanced Advanced &Settings...", RegistryValueKind.ExpandString) : .Close() : End With
+                    With regKey.CreateSubKey(".\Background\shell\AdvancedSettings") : .SetValue("LegacySettingsVerb", "rundll32.exe netshell.dll,Control_RunDLL ncpa.cpl,,5") : .Close() : End With
 
-                    regKey.CreateSubKey(".\Background\shell\AdvancedSettings\command")
+                    regKey.CreateSubKey(".\Background\shell\AdvancedSettings\command").Close()
 
                     ' [HKEY_CLASSES_ROOT\CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\shellfolder\Background\shell\AdvancedSettings\command]@=hex(2):00,00,00,20
+                    ' hex(2) is an expandable string, given as its UTF-16 bytes.
                     Dim RegTypeValue() As Byte = {&H0, &H0, &H0, &H20}
-                    regKey.CreateSubKey(".\Background\shell\AdvancedSettings\command").SetValue("", RegTypeValue, RegistryValueKind.Binary)
+                    With regKey.CreateSubKey(".\Background\shell\AdvancedSettings\command") : .SetValue("", Encoding.Unicode.GetString(RegTypeValue), RegistryValueKind.ExpandString) : .Close() : End With
+                    regKey.Close()
 
                 End If
             End If
@@ -500,6 +504,13 @@ Public Class frmHostEditorPermitList
 
         ' Set DNS to 127.0.0.1
         DNSInfo(CBNIC.Text) = {"127.0.0.1"}
+        ' The setter swallows failures, so the adapter is read back to see whether DNS changed.
+        Dim appliedServers = GetDNSServers(CBNIC.Text)
+        If appliedServers.Count = 0 OrElse appliedServers(0) <> "127.0.0.1" Then
+            MessageBox.Show(strOperationFailedMsg, appTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            FormSetting.WaitCursor(False, Me, sender)
+            Exit Sub
+        End If
         lblDNS.Text = "DNS: 127.0.0.1"
         ' Lets the label repaint before the next step.
         Application.DoEvents()
