@@ -119,17 +119,17 @@ Public Class AdvTreeSpecialColumnSorter
         Dim unit As String = ""
         ' 正则表达式匹配文件大小格式 (支持小数点)
         Dim regex As New System.Text.RegularExpressions.Regex("^(\d+(?:,\d{3})*(?:\.\d+)?)\s*(bytes?|KB|MB|GB|TB|PB)?(?:\s.*)?$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        Dim match1 As System.Text.RegularExpressions.Match = regex.Match(text)
+        Dim match As System.Text.RegularExpressions.Match = regex.Match(text)
 
-        If match1.Success Then
+        If match.Success Then
             ' 提取数值部分，处理千分位分隔符
-            Dim numStr As String = match1.Groups(1).Value.Replace(",", "")
+            Dim numStr As String = match.Groups(1).Value.Replace(",", "")
             ' Invariant culture makes "." the decimal point on every system locale, e.g. "1,536.5"
             ' becomes 1536.5 after the commas are removed.
             Dim numValue As Double = Double.Parse(numStr, System.Globalization.CultureInfo.InvariantCulture)
 
             ' 提取单位并转换为字节
-            unit = match1.Groups(2).Value.ToUpper()
+            unit = match.Groups(2).Value.ToUpper()
 
             Select Case unit
                 Case "BYTE", "BYTES"
@@ -162,7 +162,7 @@ Public Class AdvTreeSpecialColumnSorter
         ' Exceptions are swallowed so a bad column never interrupts the UI.
         Try
             ' A negative index or one past the last column leaves the tree unchanged.
-            If AdvTreeName Is Nothing OrElse (If(IndexColumn >= 0, IndexColumn >= AdvTreeName.Columns.Count, True)) Then
+            If AdvTreeName Is Nothing OrElse IndexColumn < 0 OrElse IndexColumn >= AdvTreeName.Columns.Count Then
                 Return
             End If
 

@@ -19,7 +19,7 @@ Public Class FormatUnit
     Public Shared Function ConvertBytesToNumberAndUnitSize(ByVal bytes As Long) As String
 
         If bytes < 0 Then
-            Return String.Format("N/A", EnumSizeUnit.Byte.ToString)
+            Return "N/A"
         Else
 
             ' Divides by 1024 until below 1024 or PB is reached, e.g. 1610612736 gives "1.5 GB";

@@ -43,8 +43,7 @@ Public Class MyClsAccessXML
         Try
 
 
-            Dim col As DataColumn
-            col = dt.Columns.Add("key", GetType(System.String))
+            dt.Columns.Add("key", GetType(System.String))
             Dim xmlDoc As New Xml.XmlDocument
             ' A missing or unreadable file yields an empty table that still has its columns, not
             ' an error.
@@ -94,10 +93,8 @@ Public Class MyClsAccessXML
         Try
 
 
-            Dim colKey As DataColumn
-            colKey = dt.Columns.Add("key", GetType(System.String))
-            Dim colValue As DataColumn
-            colValue = dt.Columns.Add("value", GetType(System.String))
+            dt.Columns.Add("key", GetType(System.String))
+            dt.Columns.Add("value", GetType(System.String))
             Dim xmlDoc As New Xml.XmlDocument
             xmlDoc.Load(XMLPath)
             Dim xmlNode As Xml.XmlNodeList = xmlDoc.DocumentElement.ChildNodes
@@ -110,7 +107,7 @@ Public Class MyClsAccessXML
                             For Each e As Xml.XmlElement In sonNode
                                 detailInfo(0) = e.Attributes("key").Value
                                 detailInfo(1) = e.Attributes("value").Value
-                                Dim newRow As DataRow = dt.Rows.Add(detailInfo)
+                                dt.Rows.Add(detailInfo)
                             Next
                         End If
                     End If
@@ -137,12 +134,9 @@ Public Class MyClsAccessXML
         Try
 
 
-            Dim colKey As DataColumn
-            colKey = dt.Columns.Add("key", GetType(System.String))
-            Dim colValue As DataColumn
-            colValue = dt.Columns.Add("value", GetType(System.String))
-            Dim colThree As DataColumn
-            colThree = dt.Columns.Add("three", GetType(System.String))
+            dt.Columns.Add("key", GetType(System.String))
+            dt.Columns.Add("value", GetType(System.String))
+            dt.Columns.Add("three", GetType(System.String))
             Dim xmlDoc As New Xml.XmlDocument
             xmlDoc.Load(XMLPath)
             Dim xmlNode As Xml.XmlNodeList = xmlDoc.DocumentElement.ChildNodes
@@ -198,7 +192,7 @@ Public Class MyClsAccessXML
                 ' Old sections match ignoring case, but the new section is created with
                 ' XMLNodeName exactly as passed.
                 If NOD.Name.ToLower = XMLNodeName.ToLower Then
-                    Dim delChildNode = node.RemoveChild(NOD)
+                    node.RemoveChild(NOD)
                 End If
             Next
 
@@ -223,7 +217,7 @@ Public Class MyClsAccessXML
                     xmlNodeE.SetAttribute(If(i = 1, "value", If(i = 2, "three", "value" & i)), row(i).ToString)
                 Next
 
-                Dim appendedNode = newNode.AppendChild(xmlNodeE)
+                newNode.AppendChild(xmlNodeE)
             Next
 
 
@@ -313,7 +307,7 @@ Public Class MyClsAccessXML
         dt.Columns.Add("key", GetType(System.String)) '添加第一列结构，不可重复
         '根据CheckBoxes来构建DataTable 
         For index As Integer = 1 To ColumnCount - 1
-            Dim col As DataColumn = dt.Columns.Add("value" & index, GetType(System.String)) '添加其余列的结构，第2-last列结构可重复
+            dt.Columns.Add("value" & index, GetType(System.String)) '添加其余列的结构，第2-last列结构可重复
             a = index
         Next index
         If IsCheckBoxes Then
@@ -330,7 +324,7 @@ Public Class MyClsAccessXML
             ' a still holds the last column index from the loops above, or 0 with a single column,
             ' so the check state lands in the extra slot; CStr gives "True" or "False".
             If IsCheckBoxes Then detailInfo(a + 1) = CStr(listViewItem.Checked) '获取ListView复选框值              
-            Dim newRow As DataRow = dt.Rows.Add(detailInfo)
+            dt.Rows.Add(detailInfo)
         Next
         Return dt
     End Function

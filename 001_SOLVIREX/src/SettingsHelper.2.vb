@@ -320,11 +320,11 @@ Public Class SettingsHelper
 
     '获取控制面板项名称
     Private Shared Function GetDisplayName(ByVal MapSubtreeName As String, ByVal PageKey As String) As String
-        Dim initCommand = "@{Microsoft." & MapSubtreeName & ".pri?ms-resource://Microsoft./Resources/" & PageKey & "}"
-        Dim IsSystemResourced = GetResourceStringFromFile.GetResourceFromIndirectString(initCommand)
+        Dim indirectString = "@{Microsoft." & MapSubtreeName & ".pri?ms-resource://Microsoft./Resources/" & PageKey & "}"
+        Dim resolvedName = GetResourceStringFromFile.GetResourceFromIndirectString(indirectString)
 
         ' A Nothing result from the resource lookup becomes "".
-        Return If(IsSystemResourced, "")
+        Return If(resolvedName, "")
     End Function
 
     '获取设置页在Windows 10中的全名

@@ -163,10 +163,10 @@ Public Class SystemCommandRunner
     End Function
 
     Public Shared Sub LaunchCMD(commandLine As String, Optional isShowWindow As Boolean = True)
-        Dim _runOk As Boolean
+        Dim runOk As Boolean
         ' The window is kept open with /k and the call waits for exit, so when the window is shown
         ' this blocks until the user closes it.
-        RunCmd(commandLine, _runOk, isShowWindow, False, True, False, Nothing)
+        RunCmd(commandLine, runOk, isShowWindow, False, True, False, Nothing)
     End Sub
 
     ''' <summary>
@@ -219,8 +219,7 @@ Public Class SystemCommandRunner
                 End If
                 ' Example: {"Get-Date", "exit 1"} becomes "Get-Date; exit 1", which runs as one
                 ' command line.
-                Dim joinedCmd = String.Join("; ", arr)
-                runArg = joinedCmd
+                runArg = String.Join("; ", arr)
             Else
                 ' Any other argument type, including Nothing, is rejected without starting a
                 ' process.
@@ -358,20 +357,15 @@ Public Class SystemCommandRunner
                                 proc.WaitForExit()
                             End If
 
-                            If waitForExit Then
-                                runOk = proc.ExitCode = 0
-                                If runOk Then
-                                    Return stdout
-                                Else
-                                    If Not String.IsNullOrEmpty(stderr) Then
-                                        Return stderr
-                                    Else
-                                        Return ""
-                                    End If
-                                End If
+                            runOk = proc.ExitCode = 0
+                            If runOk Then
+                                Return stdout
                             Else
-                                runOk = True
-                                Return ""
+                                If Not String.IsNullOrEmpty(stderr) Then
+                                    Return stderr
+                                Else
+                                    Return ""
+                                End If
                             End If
                         Else
                             ' 不等待进程退出也不捕获输出
