@@ -132,7 +132,7 @@ Public Class HostEditorTests
         Dim oldPath As String = FakeNslookup()
         Try
             editor.biAddPermitted.RaiseClick()
-            Assert.Equal(strXXClickToAdd, AllControls(editor.atHostEditor).OfType(Of TextBox).Single().Text)
+            Assert.Equal(strClickToAdd, AllControls(editor.atHostEditor).OfType(Of TextBox).Single().Text)
             TypeInCell(editor, "example.com")
             ' The www. twin opens for editing next, and each row gets its own address.
             Assert.Equal("www.example.com", Nodes(editor).Last().Text)
@@ -146,7 +146,7 @@ Public Class HostEditorTests
             ' A row left with its caption, which is no domain, or given a host already listed is dropped;
             ' the second also says why.
             editor.biAddPermitted.RaiseClick()
-            TypeInCell(editor, strXXClickToAdd)
+            TypeInCell(editor, strClickToAdd)
             editor.biAddPermitted.RaiseClick()
             TypeInCell(editor, "ADS.example.com")
             Assert.Equal(Text(editor, "strSameHostExistsMsg"), Toast(editor))

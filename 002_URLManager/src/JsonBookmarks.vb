@@ -2,7 +2,6 @@ Imports System.IO
 Imports DevComponents.AdvTree
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
-Imports System.Windows.Forms.LinkLabel
 
 ''' <summary>
 ''' Loads a browser bookmark JSON file into an AdvTree. Each node's Tag holds the JSON path of its
@@ -44,14 +43,12 @@ Public Class JsonBookmarks
 
     Private Sub GetBookmarkFolderName()
 #Disable Warning BC42016 ' Conversion from 'JToken' to 'String' is not supported.
-#Disable Warning BC42016 ' Conversion from 'JToken' to 'String' is not supported.
         ' If "roots" or "bookmark_bar" is missing, this throws, and GetBookmarks catches the
         ' exception.
         Dim tokenBookmarksBar As JToken = o_JObject("roots")("bookmark_bar")
         nameBookmarksBar = tokenBookmarksBar.Value(Of String)("name")
         Dim tokenOther As JToken = o_JObject("roots")("other")
         nameOther = tokenOther.Value(Of String)("name")
-#Enable Warning BC42016 ' Conversion from 'JToken' to 'String' is not supported.
 #Enable Warning BC42016 ' Conversion from 'JToken' to 'String' is not supported.
     End Sub
 
@@ -66,11 +63,11 @@ Public Class JsonBookmarks
             ' Seven blank cells are added so the root row has as many cells as the bookmark rows
             ' created by CreateNode.
             RootNode.Cells.Add(New Cell(""))
-            Dim idRoot As Integer = RootNode.Cells.Add(New Cell(""))
-            Dim guidRoot As Integer = RootNode.Cells.Add(New Cell(""))
-            Dim typeRoot As Integer = RootNode.Cells.Add(New Cell(""))
             RootNode.Cells.Add(New Cell(""))
-            Dim datemodifiedRoot As Integer = RootNode.Cells.Add(New Cell(""))
+            RootNode.Cells.Add(New Cell(""))
+            RootNode.Cells.Add(New Cell(""))
+            RootNode.Cells.Add(New Cell(""))
+            RootNode.Cells.Add(New Cell(""))
             RootNode.Cells.Add(New Cell(""))
 
             SetAdvTreeNodeHeightFromContext(RootNode)
@@ -84,16 +81,16 @@ Public Class JsonBookmarks
         If nameOther <> "" Then
             Dim OtherNode As New Node(nameOther)
             OtherNode.Tag = o_JObject("roots")("other").Path
-            Dim urlOther As Integer = OtherNode.Cells.Add(New Cell(""))
-            Dim idOther As Integer = OtherNode.Cells.Add(New Cell(""))
-            Dim guidOther As Integer = OtherNode.Cells.Add(New Cell(""))
             OtherNode.Cells.Add(New Cell(""))
             OtherNode.Cells.Add(New Cell(""))
-            Dim datemodifiedOther As Integer = OtherNode.Cells.Add(New Cell(""))
+            OtherNode.Cells.Add(New Cell(""))
+            OtherNode.Cells.Add(New Cell(""))
+            OtherNode.Cells.Add(New Cell(""))
+            OtherNode.Cells.Add(New Cell(""))
             OtherNode.Cells.Add(New Cell(""))
 
             SetAdvTreeNodeHeightFromContext(OtherNode)
-            Dim otherIndex As Integer = AdvTreeControl.Nodes.Add(OtherNode)
+            AdvTreeControl.Nodes.Add(OtherNode)
             ' Passing "other" makes the walk start from roots.other.children.
             GetBookmarkChildren(OtherNode, , "other")
 
@@ -121,11 +118,11 @@ Public Class JsonBookmarks
             RootNode.Tag = tokenRoot.Path
 
             For k = 1 To 7
-                Dim hiddenCell As Integer = RootNode.Cells.Add(New Cell(""))
+                RootNode.Cells.Add(New Cell(""))
             Next
 
             SetAdvTreeNodeHeightFromContext(RootNode)
-            Dim index As Integer = AdvTreeControl.Nodes.Add(RootNode)
+            AdvTreeControl.Nodes.Add(RootNode)
             GetBookmarkChildren(RootNode, Nothing, rootKey)
         Catch ex As Exception
 
@@ -142,7 +139,7 @@ Public Class JsonBookmarks
         End If
         If jobject Is Nothing Then Return
 
-        If HasChi(jobject) Then
+        If HasKey(jobject) Then
             GetBookmarkChildren(node, jobject("children"), type)
         Else
             For Each tokenChild As JToken In jobject
@@ -152,14 +149,14 @@ Public Class JsonBookmarks
                     Dim nodeChild As Node = Nothing
                     ' Entries with date_modified are treated as folders and recursed into. Other
                     ' entries with a name are treated as leaves.
-                    If HasChi(tokenChild, "date_modified") Then
+                    If HasKey(tokenChild, "date_modified") Then
                         nodeChild = CreateNode(tokenChild("id").ToString, tokenChild("name").ToString, tokenChild("date_added").ToString, tokenChild("guid").ToString, tokenChild("type").ToString, , tokenChild("date_modified").ToString, tokenChild.Path)
                         Dim tokenChildren As JToken = tokenChild("children")
                         If nodeChild IsNot Nothing AndAlso tokenChildren IsNot Nothing Then
                             GetBookmarkChildren(nodeChild, tokenChildren, type)
                         End If
 
-                    ElseIf HasChi(tokenChild, "name") Then
+                    ElseIf HasKey(tokenChild, "name") Then
 
                         Dim url As String = ""
                         If tokenChild("url") IsNot Nothing Then url = tokenChild("url").ToString
@@ -169,7 +166,7 @@ Public Class JsonBookmarks
                     If nodeChild IsNot Nothing Then
                         SetAdvTreeNodeHeightFromContext(nodeChild)
 
-                        Dim indexAdd As Integer = node.Nodes.Add(nodeChild)
+                        node.Nodes.Add(nodeChild)
                     End If
 
                 Catch ex As Exception
@@ -188,16 +185,16 @@ Public Class JsonBookmarks
 
         ' The cell order after the name is url, date added, type, guid, id, icon placeholder and
         ' date modified.
-        Dim urlIndex As Integer = Node.Cells.Add(New Cell(url))
+        Node.Cells.Add(New Cell(url))
         'Convert value datime origin (long) to datime format 
         dateadded = ConvertDate(dateadded)
         Node.Cells.Add(New Cell(dateadded))
 
-        Dim typeIndex As Integer = Node.Cells.Add(New Cell(type))
-        Dim guidIndex As Integer = Node.Cells.Add(New Cell(guid))
-        Dim idIndex As Integer = Node.Cells.Add(New Cell(id))
-        Dim phIndex As Integer = Node.Cells.Add(New Cell("")) 'placehoder for Column Icon image
-        Dim datemodifiedIndex As Integer = Node.Cells.Add(New Cell(""))
+        Node.Cells.Add(New Cell(type))
+        Node.Cells.Add(New Cell(guid))
+        Node.Cells.Add(New Cell(id))
+        Node.Cells.Add(New Cell("")) 'placehoder for Column Icon image
+        Node.Cells.Add(New Cell(""))
 
         Node.Tag = path
         Return Node
@@ -207,7 +204,7 @@ Public Class JsonBookmarks
     ''' Returns True only when the key exists. Indexing a JArray by a string key throws, which is
     ''' caught here and yields False.
     ''' </summary>
-    Private Function HasChi(jtoken As JToken, Optional key As String = "children") As Boolean
+    Private Function HasKey(jtoken As JToken, Optional key As String = "children") As Boolean
         Dim res As Boolean = False
         Try
             If jtoken(key) IsNot Nothing Then
@@ -310,7 +307,7 @@ Public Class JsonBookmarks
 
         ' The stored checksum no longer matches the edited content, so it is dropped instead of
         ' being left stale.
-        Dim removed As Boolean = o_JObject.Remove("checksum")
+        o_JObject.Remove("checksum")
 
         ' Serialize the JObject to a JSON string
         Dim editedJson As String = JsonConvert.SerializeObject(o_JObject, Formatting.Indented)

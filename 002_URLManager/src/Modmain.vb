@@ -52,10 +52,10 @@ Module Module_FavCheckerOptions
     ''' </summary>
     Property FCTimeout() As Byte
         Get
-            Return SOLVIREX.OperateRegistry.REG_DWORD_GetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, $"FC Timeout", 5)
+            Return SOLVIREX.OperateRegistry.REG_DWORD_GetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, "FC Timeout", 5)
         End Get
         Set(ByVal value As Byte)
-            SOLVIREX.OperateRegistry.REG_DWORD_SetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, $"FC Timeout", value)
+            SOLVIREX.OperateRegistry.REG_DWORD_SetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, "FC Timeout", value)
         End Set
     End Property
     ''' <summary>
@@ -63,10 +63,10 @@ Module Module_FavCheckerOptions
     ''' </summary>
     Property FCThreadNumber() As Integer
         Get
-            Return SOLVIREX.OperateRegistry.REG_DWORD_GetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, $"FC Thread Number", 5)
+            Return SOLVIREX.OperateRegistry.REG_DWORD_GetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, "FC Thread Number", 5)
         End Get
         Set(ByVal value As Integer)
-            SOLVIREX.OperateRegistry.REG_DWORD_SetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, $"FC Thread Number", value)
+            SOLVIREX.OperateRegistry.REG_DWORD_SetValue(Microsoft.Win32.Registry.CurrentUser, configKeyName, "FC Thread Number", value)
         End Set
     End Property
 End Module

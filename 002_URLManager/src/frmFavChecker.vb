@@ -267,15 +267,12 @@ Public Class frmFavChecker
     End Sub
     Private Sub btnXOptions_Click(sender As Object, e As EventArgs) Handles btnxOptions.Click
         Dim o_frmFavCheckerOptions = New frmFavCheckerOptions
-        Dim result As DialogResult
-        result = o_frmFavCheckerOptions.ShowDialog()
+        o_frmFavCheckerOptions.ShowDialog()
     End Sub
     Private Sub btnxOpen_Click(sender As Object, e As EventArgs) Handles btnxOpen.Click
-        Dim respURL As Process
-
         ' Cell 1 holds the URL. Process.Start hands it to the shell, which opens the default
         ' handler.
-        respURL = Process.Start(currentAdvTree.SelectedNode.Cells(1).Text)
+        Process.Start(currentAdvTree.SelectedNode.Cells(1).Text)
     End Sub
     Private Sub btnXStartCheck_Click(sender As Object, e As EventArgs) Handles btnxStartCheck.Click
         ' Tag holds "Start" or "Stop". It is first set to "Start" by StopCheck, called from the
@@ -365,7 +362,7 @@ Public Class frmFavChecker
                                                                       Return
                                                                   End If
 
-                                                                  UpdateNodeCellText(node, ReponseColumnIndex, $"{strConnectingMsg}")
+                                                                  UpdateNodeCellText(node, ReponseColumnIndex, strConnectingMsg)
 
                                                                   Dim ping = SOLVIREX.InternetConnectionCheck.IsURLAccessible(TargetURL, timeout)
 
@@ -402,7 +399,7 @@ Public Class frmFavChecker
                                                               ' check threw into the empty Catch. The count
                                                               ' therefore climbs to Nodes.Count, which matches the
                                                               ' liPB.Maximum set in ReadyCheck.
-                                                              Dim completedCount As Integer = Interlocked.Increment(progressValue)
+                                                              Interlocked.Increment(progressValue)
 
                                                               ' Update progress bar
                                                               UpdateProgressBar(progressValue)
@@ -635,7 +632,7 @@ Public Class frmFavChecker
             o_frmMain.liStatus.Text = statusText
         End If
     End Sub
-    Private Sub atIEBookmarks_AfterCheck(sender As Object, e As AdvTreeCellEventArgs) Handles atEdgeBookmarks.AfterCheck, atChromeBookmarks.AfterCheck
+    Private Sub AdvTree_AfterCheck(sender As Object, e As AdvTreeCellEventArgs) Handles atEdgeBookmarks.AfterCheck, atChromeBookmarks.AfterCheck
         ' During Select All, SetControlStatus would otherwise run once per node; cbSelectAll_Click
         ' calls it once at the end instead.
         If checkingAll = False Then
@@ -643,7 +640,7 @@ Public Class frmFavChecker
         End If
     End Sub
 
-    Private Sub atIEBookmarks_SelectedIndexChanged(sender As Object, e As EventArgs) Handles atEdgeBookmarks.SelectedIndexChanged, atChromeBookmarks.SelectedIndexChanged
+    Private Sub AdvTree_SelectedIndexChanged(sender As Object, e As EventArgs) Handles atEdgeBookmarks.SelectedIndexChanged, atChromeBookmarks.SelectedIndexChanged
         SetControlStatus()
     End Sub
 
@@ -686,14 +683,14 @@ Public Class frmFavChecker
             currentAdvTree.ExpandAll()
 
             sbToggle.SymbolSet = DevComponents.DotNetBar.eSymbolSet.Material
-            sbToggle.Symbol = ChrW(CType("&HE316", Integer))
+            sbToggle.Symbol = ChrW(&HE316)
         Else
             sbToggle.Tag = "Collapse"
 
             currentAdvTree.CollapseAll()
 
             sbToggle.SymbolSet = DevComponents.DotNetBar.eSymbolSet.Material
-            sbToggle.Symbol = ChrW(CType("&HE313", Integer))
+            sbToggle.Symbol = ChrW(&HE313)
         End If
     End Sub
     Private Sub SetControlStatus()

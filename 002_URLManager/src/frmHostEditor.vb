@@ -58,7 +58,7 @@ Public Class frmHostEditor
 
         ' The connection check only informs the user; the list loads either way.
         If InternetConnectionCheck.IsInternetConnected() = False Then
-            Dim ret As DialogResult = MessageBox.Show(strNotConnectedMsg, appTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(strNotConnectedMsg, appTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
         LoadHosts()
     End Sub
@@ -203,7 +203,7 @@ Public Class frmHostEditor
                             hostsEntryLineIndexes.Add(currentLineIndex)
 
                             FormSetting.SetAdvTreeNodeHeightFromContext(hostNode)
-                            Dim nindex As Integer = atHostEditor.Nodes.Add(hostNode)
+                            atHostEditor.Nodes.Add(hostNode)
                         End If
                     End If
                     Application.DoEvents()
@@ -321,7 +321,7 @@ Public Class frmHostEditor
 
     Private Sub biAddPermitted_Click(sender As Object, e As EventArgs) Handles biAddPermitted.Click
         adding = True
-        AddAllowedEntry(strXXClickToAdd)
+        AddAllowedEntry(strClickToAdd)
     End Sub
 
     ''' <summary>
@@ -332,7 +332,7 @@ Public Class frmHostEditor
     Private Sub AddAllowedEntry(ByVal Caption As String)
         Dim hostNode As New DevComponents.AdvTree.Node(Caption)
         hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
-        Dim indexCell As Integer = hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
+        hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
         hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
         hostNode.CheckBoxVisible = True
         hostNode.Checked = True
@@ -345,7 +345,7 @@ Public Class frmHostEditor
 
     Private Sub biAddBlocked_Click(sender As Object, e As EventArgs) Handles biAddBlocked.Click
         adding = True
-        AddBlockedEntry(strXXClickToAdd)
+        AddBlockedEntry(strClickToAdd)
     End Sub
 
     ''' <summary>
@@ -353,14 +353,14 @@ Public Class frmHostEditor
     ''' </summary>
     Private Sub AddBlockedEntry(ByVal Caption As String)
         Dim hostNode As New DevComponents.AdvTree.Node(Caption)
-        Dim indexHost As Integer = hostNode.Cells.Add(New DevComponents.AdvTree.Cell("0.0.0.0"))
-        Dim indexComment As Integer = hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
-        Dim indexStatus As Integer = hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
+        hostNode.Cells.Add(New DevComponents.AdvTree.Cell("0.0.0.0"))
+        hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
+        hostNode.Cells.Add(New DevComponents.AdvTree.Cell(""))
         hostNode.CheckBoxVisible = True
         hostNode.Checked = True
 
         FormSetting.SetAdvTreeNodeHeightFromContext(hostNode)
-        Dim nIndex As Integer = atHostEditor.Nodes.Add(hostNode)
+        atHostEditor.Nodes.Add(hostNode)
         hostNode.BeginEdit()
         SetControlStatus()
     End Sub
@@ -415,7 +415,7 @@ Public Class frmHostEditor
         PingIP(atHostEditor.SelectedNode)
     End Sub
 
-    Private Sub biVerifyAllUnknown_Click(sender As Object, e As EventArgs) Handles biVerifyAll.Click
+    Private Sub biVerifyAll_Click(sender As Object, e As EventArgs) Handles biVerifyAll.Click
         UseWaitCursor = True
         For Each node As DevComponents.AdvTree.Node In atHostEditor.Nodes
             PingIP(node)
@@ -424,7 +424,7 @@ Public Class frmHostEditor
     End Sub
 
     Private Sub biOpenHost_Click(sender As Object, e As EventArgs) Handles biOpenHost.Click
-        Dim proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(String.Format("http://{0}", atHostEditor.SelectedNode.Text))
+        System.Diagnostics.Process.Start(String.Format("http://{0}", atHostEditor.SelectedNode.Text))
     End Sub
 
     Private Sub BiBackup_Click(sender As Object, e As EventArgs) Handles biBackup.Click
@@ -468,11 +468,10 @@ Public Class frmHostEditor
             .FileName = ""
             If .ShowDialog() = DialogResult.OK Then
                 Try
-                    Dim str As String = .FileName
                     ' Overwrites the hosts file, then reloads so the tree and line cache describe
                     ' the restored file. Otherwise a save from the old rows would map to the wrong
                     ' lines.
-                    System.IO.File.Copy(str, hostsFile, True)
+                    System.IO.File.Copy(.FileName, hostsFile, True)
                     LoadHosts()
                     ShowHelpTip.ShowToastNotification(Me, strBackupRestoredMsg, 3000, DevComponents.DotNetBar.eToastPosition.MiddleCenter, False, False)
                 Catch ex As Exception
@@ -484,7 +483,7 @@ Public Class frmHostEditor
 
     Private Sub biHostFile_Click(sender As Object, e As EventArgs) Handles biHostsFile.Click
         Dim frm As New frmHostEditorFile
-        Dim result As DialogResult = frm.ShowDialog
+        frm.ShowDialog()
         ' Re-read after the dialog so rows and line indexes match the file on disk.
         atHostEditor.Nodes.Clear()
         ReadHostsFile()
@@ -493,7 +492,7 @@ Public Class frmHostEditor
 
     Private Sub BtnXPermit_Click(sender As Object, e As EventArgs) Handles btnXPermit.Click
         Dim frm As New frmHostEditorPermitList
-        Dim result As DialogResult = frm.ShowDialog
+        frm.ShowDialog()
     End Sub
 
     Private Sub atHostEditor_AfterCheck(sender As Object, e As DevComponents.AdvTree.AdvTreeCellEventArgs) Handles atHostEditor.AfterCheck
@@ -538,27 +537,27 @@ Public Class frmHostEditor
             End If
 
             If Not selectedNode.Cells(1).Text = "0.0.0.0" AndAlso
-               Not selectedNode.Cells(1).Text = strTestXXClick Then
+               Not selectedNode.Cells(1).Text = strLoopbackIP Then
                 If e.Cell.ColumnHeader Is chHost Then
                     HostToIP(selectedNode)
                     ' While adding is set, finishing the host edit adds one more row of the same
                     ' kind and clears the flag. The follow-up row does not set the flag, so the
                     ' chain stops after it.
                     If adding Then
-                        If Not selectedNode.Text.StartsWith(strTestHttp) Then
-                            AddAllowedEntry(String.Format(strCheckTrueWebsite, selectedNode.Text))
+                        If Not selectedNode.Text.StartsWith(strWwwPrefix) Then
+                            AddAllowedEntry(String.Format(strWwwHostFormat, selectedNode.Text))
                         Else
-                            AddAllowedEntry(selectedNode.Text.ToLower.Replace(strTestHttp, ""))
+                            AddAllowedEntry(selectedNode.Text.ToLower.Replace(strWwwPrefix, ""))
                         End If
                         adding = False
                     End If
                 End If
             Else
                 If adding Then
-                    If Not selectedNode.Text.StartsWith(strTestHttp) Then
-                        AddBlockedEntry(String.Format(strCheckTrueWebsite, selectedNode.Text))
+                    If Not selectedNode.Text.StartsWith(strWwwPrefix) Then
+                        AddBlockedEntry(String.Format(strWwwHostFormat, selectedNode.Text))
                     Else
-                        AddBlockedEntry(selectedNode.Text.ToLower.Replace(strTestHttp, ""))
+                        AddBlockedEntry(selectedNode.Text.ToLower.Replace(strWwwPrefix, ""))
                     End If
                     adding = False
                 End If
@@ -594,7 +593,6 @@ Public Class frmHostEditor
     ''' </summary>
     Private Sub atHostEditor_NodeDoubleClick(sender As Object, e As DevComponents.AdvTree.TreeNodeMouseEventArgs) Handles atHostEditor.NodeDoubleClick
         Dim bounds1 As Rectangle = e.Node.Cells(0).Bounds
-        Dim bounds2 As Rectangle = e.Node.Cells(1).Bounds
         Dim bounds3 As Rectangle = e.Node.Cells(2).Bounds
         If e.X > bounds1.X AndAlso e.X < bounds1.X + bounds1.Width Then
             e.Node.BeginEdit()
@@ -641,7 +639,7 @@ Public Class frmHostEditor
                 ' address.
                 If atHostEditor.SelectedNode.Checked AndAlso
                    Not atHostEditor.SelectedNode.Cells(1).Text = "0.0.0.0" AndAlso
-                   Not atHostEditor.SelectedNode.Cells(1).Text = strTestXXClick Then
+                   Not atHostEditor.SelectedNode.Cells(1).Text = strLoopbackIP Then
                     biBlock.Enabled = True
                 Else
                     biBlock.Enabled = False

@@ -250,7 +250,6 @@ Public Class frmHostEditorPermitList
                         If Convert.ToString(mo("Caption")) = NICCaption Then
                             Return CType(mo("DNSServerSearchOrder"), String())
                         End If
-                    Else
                     End If
                 Next
             Catch ex As Exception
@@ -276,10 +275,9 @@ Public Class frmHostEditorPermitList
                             ' goes out with no server list. Restore relies on this by passing
                             ' Nothing.
                             If cleanedServers.Length > 0 Then objNewDNSSet("DNSServerSearchOrder") = cleanedServers
-                            Dim objSetDNS As ManagementBaseObject = mo.InvokeMethod("SetDNSServerSearchOrder", objNewDNSSet, Nothing)
+                            mo.InvokeMethod("SetDNSServerSearchOrder", objNewDNSSet, Nothing)
                             Exit For
                         End If
-                    Else
                     End If
                 Next
 
@@ -405,7 +403,7 @@ Public Class frmHostEditorPermitList
         Get
             Try
                 ' A missing ShellFolder key means hidden, so True. A read error gives False.
-                Dim shellFolderKey As RegistryKey = Registry.ClassesRoot.OpenSubKey(String.Format("{0}", "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder"))
+                Dim shellFolderKey As RegistryKey = Registry.ClassesRoot.OpenSubKey("CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder")
                 If shellFolderKey Is Nothing Then
                     Return True
                 Else
@@ -418,7 +416,7 @@ Public Class frmHostEditorPermitList
             Return False
         End Get
         Set(value As Boolean)
-            Dim regKeyName = String.Format("{0}", "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder")
+            Dim regKeyName = "CLSID\{7007ACC7-3202-11D1-AAD2-00805FC1270E}\ShellFolder"
             If value Then
                 ' Script 1:
                 ' Remove registry key 
@@ -496,7 +494,7 @@ Public Class frmHostEditorPermitList
         ' The hosts file is written before DNS is touched, so a failed write leaves DNS unchanged.
         ' The original settings saved above stay stored.
         If Not o_frmHostEditor.WriteHostFile() Then
-            Dim _Result As DialogResult = MessageBox.Show(strOperationFailedMsg, appTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(strOperationFailedMsg, appTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' The wait cursor must be reset on this early exit as well as at the end.
             FormSetting.WaitCursor(False, Me, sender)
             Exit Sub
@@ -586,12 +584,12 @@ Public Class frmHostEditorPermitList
         Dim strAccessible As String = o_frmHostEditor.GetEnumHostStausLanguae(EnumHostStaus.Accessible.ToString)
         Dim strUnknown As String = o_frmHostEditor.GetEnumHostStausLanguae(EnumHostStaus.Unknown.ToString)
         For Each hostNode As Node In o_frmHostEditor.atHostEditor.Nodes
-            ' Column 1 holds the host and column 3 the status.
-            Dim strHostCell As String = hostNode.Cells.Item(1).Text.Trim()
+            ' Column 1 holds the IP and column 3 the status.
+            Dim strIPCell As String = hostNode.Cells.Item(1).Text.Trim()
             Dim strStatusCell As String = hostNode.Cells.Item(3).Text
             Dim bResult As Boolean
             If hostNode.Checked Then
-                If strHostCell <> "" AndAlso strHostCell <> "127.0.0.1" AndAlso strHostCell <> StringLookup.GetString(4527) Then
+                If strIPCell <> "" AndAlso strIPCell <> "127.0.0.1" AndAlso strIPCell <> StringLookup.GetString(4527) Then
                     bResult = (strStatusCell = "" OrElse strStatusCell = strAccessible OrElse strStatusCell = strUnknown)
                 Else
                     bResult = False
